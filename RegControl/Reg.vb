@@ -30,48 +30,43 @@ Public Class Reg
         Return Root.OpenSubKey(Parts(1), Writable)
     End Function
 
-    Public Shared Function Reg_KeyExist(ByVal KeyPath As String) As Boolean
+    ''' <summary>
+    ''' Runs Action on the opened key. Failed where the root is unknown, the key does not open or
+    ''' the registry raises an error.
+    ''' </summary>
+    Private Shared Function OnKey(Of T)(ByVal KeyPath As String, ByVal Writable As Boolean, ByVal Failed As T, ByVal Action As Func(Of RegistryKey, T), Optional ByVal Create As Boolean = False) As T
         Try
-            Using Key As RegistryKey = OpenKey(KeyPath, False)
-                Return Key IsNot Nothing
+            Using Key As RegistryKey = OpenKey(KeyPath, Writable, Create)
+                If Key Is Nothing Then Return Failed
+                Return Action(Key)
             End Using
         Catch
-            Return False
+            Return Failed
         End Try
+    End Function
+
+    Public Shared Function Reg_KeyExist(ByVal KeyPath As String) As Boolean
+        Return OnKey(KeyPath, False, False, Function(Key) True)
     End Function
 
     Public Shared Function Reg_ValueExist(ByVal KeyPath As String, ByVal ValueName As String) As Boolean
-        Try
-            Using Key As RegistryKey = OpenKey(KeyPath, False)
-                Return Key IsNot Nothing AndAlso Key.GetValue(ValueName) IsNot Nothing
-            End Using
-        Catch
-            Return False
-        End Try
+        Return OnKey(KeyPath, False, False, Function(Key) Key.GetValue(ValueName) IsNot Nothing)
     End Function
 
     Public Shared Function Reg_SetOrCreateValue(ByVal KeyPath As String, ByVal ValueName As String, ByVal Data As Object, ByVal Kind As RegistryValueKind) As Boolean
-        Try
-            Using Key As RegistryKey = OpenKey(KeyPath, True, True)
-                If Key Is Nothing Then Return False
+        Return OnKey(KeyPath, True, False,
+            Function(Key)
                 Key.SetValue(ValueName, Data, Kind)
                 Return True
-            End Using
-        Catch
-            Return False
-        End Try
+            End Function, True)
     End Function
 
     Public Shared Function Reg_CreateSubKey(ByVal KeyPath As String, ByVal SubKeyName As String) As Boolean
-        Try
-            Using Key As RegistryKey = OpenKey(KeyPath, True)
-                If Key Is Nothing Then Return False
+        Return OnKey(KeyPath, True, False,
+            Function(Key)
                 Key.CreateSubKey(SubKeyName).Close()
                 Return True
-            End Using
-        Catch
-            Return False
-        End Try
+            End Function)
     End Function
 
     ''' <summary>
@@ -79,29 +74,18 @@ Public Class Reg
     ''' gives text: a MultiString's strings joined by vbCrLf, Binary as hex bytes, others by CStr.
     ''' </summary>
     Public Shared Function Reg_GetDataValue(ByVal KeyPath As String, ByVal ValueName As String, ByVal DoNotExpand As Boolean, ByVal AsString As Boolean) As Object
-        Try
-            Using Key As RegistryKey = OpenKey(KeyPath, False)
-                If Key Is Nothing Then Return Nothing
+        Return OnKey(Of Object)(KeyPath, False, Nothing,
+            Function(Key)
                 Dim Data As Object = Key.GetValue(ValueName, Nothing, If(DoNotExpand, RegistryValueOptions.DoNotExpandEnvironmentNames, RegistryValueOptions.None))
                 If Not AsString OrElse Data Is Nothing Then Return Data
                 If TypeOf Data Is String() Then Return Join(DirectCast(Data, String()), vbCrLf)
                 If TypeOf Data Is Byte() Then Return BitConverter.ToString(DirectCast(Data, Byte()))
                 Return CStr(Data)
-            End Using
-        Catch
-            Return Nothing
-        End Try
+            End Function)
     End Function
 
     Public Shared Function Reg_GetListValueName(ByVal KeyPath As String, ByVal Separator As String) As String
-        Try
-            Using Key As RegistryKey = OpenKey(KeyPath, False)
-                If Key Is Nothing Then Return Nothing
-                Return Join(Key.GetValueNames(), Separator)
-            End Using
-        Catch
-            Return Nothing
-        End Try
+        Return OnKey(KeyPath, False, Nothing, Function(Key) Join(Key.GetValueNames(), Separator))
     End Function
 
     ''' <summary>
@@ -109,39 +93,25 @@ Public Class Reg
     ''' value is missing.
     ''' </summary>
     Public Shared Function Reg_GetValueKind(ByVal KeyPath As String, ByVal ValueName As String, ByVal AsName As Boolean) As Object
-        Try
-            Using Key As RegistryKey = OpenKey(KeyPath, False)
-                If Key Is Nothing OrElse Key.GetValue(ValueName) Is Nothing Then Return Nothing
+        Return OnKey(Of Object)(KeyPath, False, Nothing,
+            Function(Key)
+                If Key.GetValue(ValueName) Is Nothing Then Return Nothing
                 Dim Kind As RegistryValueKind = Key.GetValueKind(ValueName)
                 If AsName Then Return Kind.ToString()
                 Return Kind
-            End Using
-        Catch
-            Return Nothing
-        End Try
+            End Function)
     End Function
 
     Public Shared Function Reg_GetSubKeyNames(ByVal KeyPath As String, ByVal Separator As String) As String
-        Try
-            Using Key As RegistryKey = OpenKey(KeyPath, False)
-                If Key Is Nothing Then Return Nothing
-                Return Join(Key.GetSubKeyNames(), Separator)
-            End Using
-        Catch
-            Return Nothing
-        End Try
+        Return OnKey(KeyPath, False, Nothing, Function(Key) Join(Key.GetSubKeyNames(), Separator))
     End Function
 
     Public Shared Function Reg_DeleteValue(ByVal KeyPath As String, ByVal ValueName As String) As Boolean
-        Try
-            Using Key As RegistryKey = OpenKey(KeyPath, True)
-                If Key Is Nothing Then Return False
+        Return OnKey(KeyPath, True, False,
+            Function(Key)
                 Key.DeleteValue(ValueName)
                 Return True
-            End Using
-        Catch
-            Return False
-        End Try
+            End Function)
     End Function
 
     ''' <summary>
@@ -149,19 +119,15 @@ Public Class Reg
     ''' and all below it.
     ''' </summary>
     Public Shared Function Reg_DeleteSubKey(ByVal KeyPath As String, ByVal SubKeyName As String, ByVal Tree As Boolean) As Boolean
-        Try
-            Using Key As RegistryKey = OpenKey(KeyPath, True)
-                If Key Is Nothing Then Return False
+        Return OnKey(KeyPath, True, False,
+            Function(Key)
                 If Tree Then
                     Key.DeleteSubKeyTree(SubKeyName)
                 Else
                     Key.DeleteSubKey(SubKeyName)
                 End If
                 Return True
-            End Using
-        Catch
-            Return False
-        End Try
+            End Function)
     End Function
 
     ''' <summary>
