@@ -8,7 +8,7 @@ Public Class Reg
     ''' <summary>
     ''' Opens a key path, creating it where Create is True. Nothing for an unknown root.
     ''' </summary>
-    Private Shared Function OpenKey(ByVal KeyPath As String, ByVal Writable As Boolean, Optional ByVal Create As Boolean = False) As RegistryKey
+    Private Shared Function OpenKey(ByVal KeyPath As String, ByVal Writable As Boolean, ByVal Create As Boolean) As RegistryKey
         Dim Parts() As String = KeyPath.TrimEnd("\"c).Split(New Char() {"\"c}, 2)
         Dim Root As RegistryKey
         Select Case Reg_LittleName(Parts(0))
