@@ -32,11 +32,9 @@ Public Class Form1
                 MsgBox(Reg.Reg_GetDataValue("HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", "Test", False, False))
             Case "7"
                 MsgBox(Reg.Reg_GetListValueName("HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Run", "/-/"))
-                Dim varlist As Object
                 Dim StrList() As String
-                varlist = Reg.Reg_GetListValueName("HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Run", "/-/")
-                ' This separator must match the one passed to Reg_GetListValueName above.
-                StrList = Split(varlist, "/-/")
+                ' The separator passed to Reg_GetListValueName and the one Split uses must match.
+                StrList = Split(Reg.Reg_GetListValueName("HKLM\SOFTWARE\Microsoft\Windows\CurrentVersion\Run", "/-/"), "/-/")
                 Dim i As Integer
                 For i = 0 To UBound(StrList)
                     ' The list is never cleared, so running step 7 again appends the names a
